@@ -98,6 +98,7 @@ Public Class frmMLRelate
         Next i
 
         listLociWithNulls.ShowDialog()
+        If Not listLociWithNulls.blnOK Then Exit Sub
 
         For i = 0 To mData.NLoci - 1
             blnNulls(i) = False
