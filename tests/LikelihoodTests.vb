@@ -1,5 +1,3 @@
-Imports kalinowski_library
-
 ''' <summary>
 ''' The likelihood of two genotypes given a relationship, the simplex that maximizes it, and the
 ''' simulated pairs of the relationship tests.

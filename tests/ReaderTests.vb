@@ -1,5 +1,3 @@
-Imports kalinowski_library
-
 ''' <summary>
 ''' The GENEPOP reader's rules and error paths.
 ''' </summary>
