@@ -37,6 +37,7 @@ Namespace Global.kalinowski_library
             Dim counts As Double()
             Dim pNull As Double
             Dim nullCount As Double
+            Dim nullShare As Double
             Dim nGenes As Double
             Dim change As Double
             Dim locus As Integer
@@ -82,12 +83,12 @@ Namespace Global.kalinowski_library
                             nullCount = 0
                             For allele = 0 To NAlleles(locus) - 1
                                 ' Expected A/null individuals among the apparent A/A homozygotes.
-                                counts(allele) = 0
+                                nullShare = 0
                                 If homozygotes(allele) > 0 Then
-                                    counts(allele) = homozygotes(allele) * 2 * pNull / (p(allele) + 2 * pNull)
+                                    nullShare = homozygotes(allele) * 2 * pNull / (p(allele) + 2 * pNull)
                                 End If
-                                nullCount += counts(allele)
-                                counts(allele) = hetCopies(allele) + 2 * homozygotes(allele) - counts(allele)
+                                nullCount += nullShare
+                                counts(allele) = hetCopies(allele) + 2 * homozygotes(allele) - nullShare
                             Next allele
                             change = Math.Abs(nullCount / nGenes - pNull)
                             pNull = nullCount / nGenes
