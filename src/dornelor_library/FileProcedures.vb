@@ -9,6 +9,7 @@ Namespace Global.dornelor_library
 
             dlgOpen.Filter = strFilter
             dlgOpen.Title = strTitle
+            dlgOpen.InitialDirectory = CurDir()
             If dlgOpen.ShowDialog() = DialogResult.OK Then
                 Return dlgOpen.FileName
             End If
