@@ -120,7 +120,9 @@ Public Class frmMLRelate
 
         ' Earlier null and relatedness output was computed with the old flags, so it is cleared
         ' rather than left on screen.
+        rtbNulls.Select(0, 0)
         rtbNulls.Text = ""
+        rtbRelatedness.Select(0, 0)
         rtbRelatedness.Text = ""
     End Sub
 
@@ -185,6 +187,7 @@ Public Class frmMLRelate
         strOutput = strOutput & "Rousset F and M Raymond (1995) Testing heterozygote excess and deficiency. Genetics 140:1413-1419" & vbCrLf
         strOutput = strOutput & "Guo SW and EA Thompson (1992) Performing the exact test of Hardy-Weinberg proportions for multiple alleles. Biometrics 48:361-372." & vbCrLf
 
+        rtbNulls.Select(0, 0)
         rtbNulls.Text = strOutput
 
         tabsData.SelectedTab = tabNulls
@@ -207,6 +210,7 @@ Public Class frmMLRelate
         strTmp = strTmp & "Locus".PadRight(CType(mData.DataBaseline, CGenotypesInSample).LocusIDsPaddedLength) & vbTab & "N" & vbCrLf
         strTmp = strTmp & mData.DataBaseline.SampleSizesToString
 
+        rtbGeneral.Select(0, 0)
         rtbGeneral.Text = strTmp
         tabsData.SelectedTab = tabGeneral
     End Sub
@@ -222,6 +226,7 @@ Public Class frmMLRelate
         strTmp = "Allele frequencies OBSERVED" & vbCrLf & vbCrLf
         strTmp = strTmp & mData.DataBaseline.AlleleFrequenciesToString
 
+        rtbGeneral.Select(0, 0)
         rtbGeneral.Text = strTmp
         tabsData.SelectedTab = tabGeneral
     End Sub
@@ -253,6 +258,7 @@ Public Class frmMLRelate
         ' Re-estimated on every request, so the output reflects the current flags.
         mData.DataBaseline.EstimateNullAlleleFrequencies_EM()
 
+        rtbNulls.Select(0, 0)
         rtbNulls.Text = mData.DataBaseline.AlleleFrequenciesWithNullToString
         tabsData.SelectedTab = tabNulls
     End Sub
@@ -263,6 +269,7 @@ Public Class frmMLRelate
             Exit Sub
         End If
 
+        rtbGeneral.Select(0, 0)
         rtbGeneral.Text = mData.DataBaseline.NAllelesToString
 
         tabsData.SelectedTab = tabGeneral
@@ -281,6 +288,7 @@ Public Class frmMLRelate
         strTmp = strTmp & vbCrLf
         strTmp = strTmp & mData.DataBaseline.HexpToString
 
+        rtbGeneral.Select(0, 0)
         rtbGeneral.Text = strTmp
 
         tabsData.SelectedTab = tabGeneral
@@ -312,6 +320,7 @@ Public Class frmMLRelate
 
         Cursor.Current = Cursors.Default
 
+        rtbRelatedness.Select(0, 0)
         rtbRelatedness.Text = strOutput.ToString
         tabsData.SelectedTab = tabRelatedness
     End Sub
@@ -346,6 +355,7 @@ Public Class frmMLRelate
             .Append(mData.RelatednessList_Estimated("ML"))
         End With
 
+        rtbRelatedness.Select(0, 0)
         rtbRelatedness.Text = strOutput.ToString
         tabsData.SelectedTab = tabRelatedness
 
@@ -356,9 +366,13 @@ Public Class frmMLRelate
     ''' </summary>
     Private Sub File_Close(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuClose.Click
         mData = Nothing
+        rtbGeneral.Select(0, 0)
         rtbGeneral.Text = ""
+        rtbGenotypes.Select(0, 0)
         rtbGenotypes.Text = ""
+        rtbNulls.Select(0, 0)
         rtbNulls.Text = ""
+        rtbRelatedness.Select(0, 0)
         rtbRelatedness.Text = ""
 
         tabsData.SelectedTab = tabGenotypes
@@ -392,6 +406,7 @@ Public Class frmMLRelate
 
         strOutput = "Estimated relatedness between " & mData.IndIDS(listInds.Ind1) & " and " & mData.IndIDS(listInds.Ind2) & " is " & Format(estimatedRelatedness, "0.00") & "."
 
+        rtbRelatedness.Select(0, 0)
         rtbRelatedness.Text = strOutput
         tabsData.SelectedTab = tabRelatedness
     End Sub
@@ -446,6 +461,7 @@ Public Class frmMLRelate
         strOutput = strOutput & vbCrLf
         strOutput = strOutput & mData.RelationshipList_LRT(nRandomizations, Alpha)
 
+        rtbRelatedness.Select(0, 0)
         rtbRelatedness.Text = strOutput
         tabsData.SelectedTab = tabRelatedness
         Cursor.Current = Cursors.Default
@@ -502,6 +518,7 @@ Public Class frmMLRelate
         strOutput = strOutput & "Interpretation: If the p value is small, you can conclude that the putative relationship " & vbCrLf
         strOutput = strOutput & "fits the data significanly better than the alternative relationship."
 
+        rtbRelatedness.Select(0, 0)
         rtbRelatedness.Text = strOutput
         tabsData.SelectedTab = tabRelatedness
     End Sub
@@ -563,6 +580,7 @@ Public Class frmMLRelate
             If i < mData.NIndsToAnalyze - 1 Then strOutput.Append(vbCrLf)
         Next i
 
+        rtbRelatedness.Select(0, 0)
         rtbRelatedness.Text = strOutput.ToString
         tabsData.SelectedTab = tabRelatedness
         Cursor.Current = Cursors.Default
@@ -611,6 +629,7 @@ Public Class frmMLRelate
             .Append(mData.RelationshipList)
         End With
 
+        rtbRelatedness.Select(0, 0)
         rtbRelatedness.Text = strOutput.ToString
         tabsData.SelectedTab = tabRelatedness
         Cursor.Current = Cursors.Default
@@ -648,6 +667,7 @@ Public Class frmMLRelate
 
         strOutput = "Estimated relatedness between " & mData.IndIDS(IPar1) & " and " & mData.IndIDS(IPar2) & " is " & relationship & "."
 
+        rtbRelatedness.Select(0, 0)
         rtbRelatedness.Text = strOutput
         tabsData.SelectedTab = tabRelatedness
     End Sub
@@ -669,6 +689,7 @@ Public Class frmMLRelate
         mData = New CGenotypesInSample_MLRelatedness_WithNulls
         If mData.OpenGenepopFile(fileToOpen) Then
 
+            rtbGenotypes.Select(0, 0)
             rtbGenotypes.Text = mData.DataToString
             tabsData.SelectedTab = tabGenotypes
         Else
