@@ -448,6 +448,7 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
                     a2 = Genotypes(ind1, locus, 1)
                     a3 = Genotypes(ind2, locus, 0)
                     a4 = Genotypes(ind2, locus, 1)
+                    If a1 <> -1 AndAlso a2 <> -1 AndAlso a3 <> -1 AndAlso a4 <> -1 Then
                     p1 = AlleleFrequencies(locus, a1)
                     p2 = AlleleFrequencies(locus, a2)
                     p3 = AlleleFrequencies(locus, a3)
@@ -457,6 +458,7 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
                     lnLParentOffspring += Math.Log(RelatednessCalculations.ProbGenotypesInRelatives("PARENTOFFSPRING", a1, a2, a3, a4, p1, p2, p3, p4, 0))
                     lnLFullSibs += Math.Log(RelatednessCalculations.ProbGenotypesInRelatives("FULLSIBS", a1, a2, a3, a4, p1, p2, p3, p4, 0))
                     lnLHalfSibs += Math.Log(RelatednessCalculations.ProbGenotypesInRelatives("HALFSIBS", a1, a2, a3, a4, p1, p2, p3, p4, 0))
+                    End If
                     ' Math.Log(0) is negative infinity. Once a running sum reaches it, the sum is
                     ' reset to -9999 so the comparisons below stay finite.
                     If lnLUnrelated = Math.Log(0) Then

@@ -51,6 +51,18 @@ Public Class LikelihoodTests
     End Sub
 
     <Fact>
+    Public Sub LRT_SkipsLociWithAMissingAllele()
+        Dim data As New CGenotypesInSample_MLRelatedness_WithNulls
+        Dim r(,) As Double
+
+        Assert.True(data.OpenGenepopFile(DataFile("small.gen")))
+        r = data.Relatedness("LRT")
+        ' i3 has a missing allele at both loci, so nothing is known of its pairs: unrelated.
+        Assert.Equal(0, r(2, 0))
+        Assert.Equal(1, r(2, 2))
+    End Sub
+
+    <Fact>
     Public Sub SimulatedPairs_ShareWhatTheirDeltaSays()
         Dim data As New CGenotypesInSample_MLRelatedness_WithNulls
         Dim boot As New CBootstrappedGenotypes_MLRelatedness_WithNulls
