@@ -512,10 +512,10 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         For ind1 = 0 To NIndsToAnalyze - 1
             r(ind1, ind1) = "-"
             For ind2 = 0 To ind1 - 1
-                ln_U = LogLikelihoodDelta_NoInbreeding([Delta_U], ind1, ind2)
-                ln_PO = LogLikelihoodDelta_NoInbreeding([Delta_PO], ind1, ind2)
-                ln_FS = LogLikelihoodDelta_NoInbreeding([Delta_FS], ind1, ind2)
-                ln_HS = LogLikelihoodDelta_NoInbreeding([Delta_HS], ind1, ind2)
+                ln_U = LogLikelihoodDelta_NoInbreeding(Delta_U, ind1, ind2)
+                ln_PO = LogLikelihoodDelta_NoInbreeding(Delta_PO, ind1, ind2)
+                ln_FS = LogLikelihoodDelta_NoInbreeding(Delta_FS, ind1, ind2)
+                ln_HS = LogLikelihoodDelta_NoInbreeding(Delta_HS, ind1, ind2)
 
                 ' The smallest value wins. Only a strict minimum assigns a label, and both cells
                 ' of the pair get the same label.
@@ -557,10 +557,10 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         'NIndsToAnalyze = the number of individuals to compare
         'MaxNAlleles = the maximum number of alleles for any locus found in the comparisons
         'Relatedness = an NIndsToAnalyze x NIndsToAnalyze matrix with the pairwise relatedness values
-        ln_U = LogLikelihoodDelta_NoInbreeding([Delta_U], ind1, ind2)
-        ln_HS = LogLikelihoodDelta_NoInbreeding([Delta_HS], ind1, ind2)
-        ln_FS = LogLikelihoodDelta_NoInbreeding([Delta_FS], ind1, ind2)
-        ln_PO = LogLikelihoodDelta_NoInbreeding([Delta_PO], ind1, ind2)
+        ln_U = LogLikelihoodDelta_NoInbreeding(Delta_U, ind1, ind2)
+        ln_HS = LogLikelihoodDelta_NoInbreeding(Delta_HS, ind1, ind2)
+        ln_FS = LogLikelihoodDelta_NoInbreeding(Delta_FS, ind1, ind2)
+        ln_PO = LogLikelihoodDelta_NoInbreeding(Delta_PO, ind1, ind2)
 
         If ln_U < ln_PO AndAlso ln_U < ln_FS AndAlso ln_U < ln_HS Then
             r = "U"
@@ -625,10 +625,10 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         strBuf.AppendLine()
         For ind1 = 0 To NIndsToAnalyze - 1
             For ind2 = 0 To ind1 - 1
-                ln_U = LogLikelihoodDelta_NoInbreeding([Delta_U], ind1, ind2)
-                ln_PO = LogLikelihoodDelta_NoInbreeding([Delta_PO], ind1, ind2)
-                ln_FS = LogLikelihoodDelta_NoInbreeding([Delta_FS], ind1, ind2)
-                ln_HS = LogLikelihoodDelta_NoInbreeding([Delta_HS], ind1, ind2)
+                ln_U = LogLikelihoodDelta_NoInbreeding(Delta_U, ind1, ind2)
+                ln_PO = LogLikelihoodDelta_NoInbreeding(Delta_PO, ind1, ind2)
+                ln_FS = LogLikelihoodDelta_NoInbreeding(Delta_FS, ind1, ind2)
+                ln_HS = LogLikelihoodDelta_NoInbreeding(Delta_HS, ind1, ind2)
 
                 If ln_U < ln_PO AndAlso ln_U < ln_FS AndAlso ln_U < ln_HS Then
                     minvalue = ln_U
@@ -1149,28 +1149,28 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         deltamin = New Double(2) {}
         E = New Double(9) {}
 
-        lnU = LogLikelihoodDelta_NoInbreeding([Delta_U], sample1, sample2)
-        lnFS = LogLikelihoodDelta_NoInbreeding([Delta_FS], sample1, sample2)
-        lnPO = LogLikelihoodDelta_NoInbreeding([Delta_PO], sample1, sample2)
+        lnU = LogLikelihoodDelta_NoInbreeding(Delta_U, sample1, sample2)
+        lnFS = LogLikelihoodDelta_NoInbreeding(Delta_FS, sample1, sample2)
+        lnPO = LogLikelihoodDelta_NoInbreeding(Delta_PO, sample1, sample2)
 
         ' One of the three tests always matches, so lnMin begins at a real likelihood. On a tie FS
         ' replaces U, while PO needs to be strictly below U.
         If lnU <= lnFS And lnU <= lnPO Then
-            deltamin(0) = [Delta_U](0)
-            deltamin(1) = [Delta_U](1)
-            deltamin(2) = [Delta_U](2)
+            deltamin(0) = Delta_U(0)
+            deltamin(1) = Delta_U(1)
+            deltamin(2) = Delta_U(2)
             lnMin = lnU
         End If
         If lnFS <= lnPO And lnFS <= lnU Then
-            deltamin(0) = [Delta_FS](0)
-            deltamin(1) = [Delta_FS](1)
-            deltamin(2) = [Delta_FS](2)
+            deltamin(0) = Delta_FS(0)
+            deltamin(1) = Delta_FS(1)
+            deltamin(2) = Delta_FS(2)
             lnMin = lnFS
         End If
         If lnPO < lnU And lnPO <= lnFS Then
-            deltamin(0) = [Delta_PO](0)
-            deltamin(1) = [Delta_PO](1)
-            deltamin(2) = [Delta_PO](2)
+            deltamin(0) = Delta_PO(0)
+            deltamin(1) = Delta_PO(1)
+            deltamin(2) = Delta_PO(2)
             lnMin = lnPO
         End If
 
@@ -1206,7 +1206,7 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         Dim deltaBest(2) As Double
         Dim ln As Double
         Dim lnmin As Double
-        Dim [Delta]() As Double
+        Dim Delta() As Double
         If AlleleFrequenciesNullAdjusted Is Nothing Then
             Me.DataBaseline.EstimateNullAlleleFrequencies_EM()
         End If
@@ -1215,28 +1215,28 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         Dim lnPO As Double
         Dim lnFS As Double
 
-        lnU = LogLikelihoodDelta_NoInbreeding([Delta_U], sample1, sample2)
-        lnFS = LogLikelihoodDelta_NoInbreeding([Delta_FS], sample1, sample2)
-        lnPO = LogLikelihoodDelta_NoInbreeding([Delta_PO], sample1, sample2)
+        lnU = LogLikelihoodDelta_NoInbreeding(Delta_U, sample1, sample2)
+        lnFS = LogLikelihoodDelta_NoInbreeding(Delta_FS, sample1, sample2)
+        lnPO = LogLikelihoodDelta_NoInbreeding(Delta_PO, sample1, sample2)
 
         If lnU <= lnFS And lnU <= lnPO Then
-            deltaBest(0) = [Delta_U](0)
-            deltaBest(1) = [Delta_U](1)
-            deltaBest(2) = [Delta_U](2)
+            deltaBest(0) = Delta_U(0)
+            deltaBest(1) = Delta_U(1)
+            deltaBest(2) = Delta_U(2)
             lnmin = lnU
         End If
 
         If lnFS <= lnPO And lnFS <= lnU Then
-            deltaBest(0) = [Delta_FS](0)
-            deltaBest(1) = [Delta_FS](1)
-            deltaBest(2) = [Delta_FS](2)
+            deltaBest(0) = Delta_FS(0)
+            deltaBest(1) = Delta_FS(1)
+            deltaBest(2) = Delta_FS(2)
             lnmin = lnFS
         End If
 
         If lnPO < lnU And lnPO <= lnFS Then
-            deltaBest(0) = [Delta_PO](0)
-            deltaBest(1) = [Delta_PO](1)
-            deltaBest(2) = [Delta_PO](2)
+            deltaBest(0) = Delta_PO(0)
+            deltaBest(1) = Delta_PO(1)
+            deltaBest(2) = Delta_PO(2)
             lnmin = lnPO
         End If
 
@@ -1244,7 +1244,7 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         For i = 1 To 10
             'random starting position
             Delta = EstimateDelta_NoInbreeding_OneStartingPoint(sample1, sample2, True)
-            ln = LogLikelihoodDelta_NoInbreeding([Delta], sample1, sample2)
+            ln = LogLikelihoodDelta_NoInbreeding(Delta, sample1, sample2)
             If ln < lnmin Then
                 lnmin = ln
                 deltaBest(0) = Delta(0)
@@ -1265,7 +1265,7 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         Dim NDIM As Integer
         Dim MPTS As Integer
         Dim iters As Integer
-        Dim [DELTA] As Double()
+        Dim DELTA As Double()
         Dim deltamin As Double()
         Dim rtol As Double
         Dim tempdelta As Double()
@@ -1281,7 +1281,7 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         Dim FE As Double
         ITMAX = 5000
         rtol = 0.00000001
-        [DELTA] = New Double(1) {}
+        DELTA = New Double(1) {}
         deltamin = New Double(2) {}
 
         NDIM = 2
@@ -1308,9 +1308,9 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         Dim ln As Double
         ReDim y(MPTS - 1)
         For i = 0 To MPTS - 1
-            [DELTA](0) = p(i, 0)
-            [DELTA](1) = p(i, 1)
-            y(i) = LogLikelihoodDelta_NoInbreeding([DELTA], sample1, sample2)
+            DELTA(0) = p(i, 0)
+            DELTA(1) = p(i, 1)
+            y(i) = LogLikelihoodDelta_NoInbreeding(DELTA, sample1, sample2)
         Next i
         'Set up the initial simplex
         psum = kalinowski_library.NumericalRecipes.GET_PSUM(p, NDIM, MPTS)
@@ -1341,16 +1341,16 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
             ' stops.
             E = 2 * Math.Abs(y(ihi) - y(ilo)) / (Math.Abs(y(ihi)) + Math.Abs(y(ilo) + 0.0000000001))
             If E < rtol Then
-                [DELTA](0) = p(ilo, 0)
-                [DELTA](1) = p(ilo, 1)
+                DELTA(0) = p(ilo, 0)
+                DELTA(1) = p(ilo, 1)
                 deltamin(0) = p(ilo, 0)
                 deltamin(1) = p(ilo, 1)
                 deltamin(2) = 1 - deltamin(0) - deltamin(1)
                 Return deltamin
             End If
             If iters > ITMAX Then
-                [DELTA](0) = p(ilo, 0)
-                [DELTA](1) = p(ilo, 1)
+                DELTA(0) = p(ilo, 0)
+                DELTA(1) = p(ilo, 1)
                 deltamin(0) = p(ilo, 0)
                 deltamin(1) = p(ilo, 1)
                 deltamin(2) = 1 - deltamin(0) - deltamin(1)
@@ -1390,9 +1390,9 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
                                 psum(1) = 0.5 * (p(i, 1) + p(ilo, 1))
                                 p(i, 0) = psum(0)
                                 p(i, 1) = psum(1)
-                                [DELTA](0) = p(i, 0)
-                                [DELTA](1) = p(i, 1)
-                                y(i) = LogLikelihoodDelta_NoInbreeding([DELTA], sample1, sample2)
+                                DELTA(0) = p(i, 0)
+                                DELTA(1) = p(i, 1)
+                                y(i) = LogLikelihoodDelta_NoInbreeding(DELTA, sample1, sample2)
                             End If
                         Next i
                         iters = iters + NDIM
