@@ -108,8 +108,6 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         ' values.
         DataBaseline.EstimateNullAlleleFrequencies_EM()
 
-        With samplenew
-        End With
         'set up the arrays---------------------------------------------------
         samplenew.Genotypes = New Integer(NIndsToAnalyze - 1, NLoci - 1, 1) {}
         '--------------------------------------------------------------------------------
@@ -547,7 +545,6 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         Dim ln_HS As Double
         Dim ln_FS As Double
         Dim ln_PO As Double
-        Dim r As String
         'returns the most likely relationship of the two individuals
 
         'if two individuals are a given relationship, it is symmetric
@@ -563,20 +560,16 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         ln_PO = LogLikelihoodDelta_NoInbreeding(Delta_PO, ind1, ind2)
 
         If ln_U < ln_PO AndAlso ln_U < ln_FS AndAlso ln_U < ln_HS Then
-            r = "U"
-            Return r
+            Return "U"
         Else
             If ln_PO < ln_U AndAlso ln_PO < ln_FS AndAlso ln_PO < ln_HS Then
-                r = "PO"
-                Return r
+                Return "PO"
             Else
                 If ln_FS < ln_U AndAlso ln_FS < ln_PO AndAlso ln_FS < ln_HS Then
-                    r = "FS"
-                    Return r
+                    Return "FS"
                 Else
                     If ln_HS < ln_U AndAlso ln_HS < ln_PO AndAlso ln_HS < ln_FS Then
-                        r = "HS"
-                        Return r
+                        Return "HS"
                     End If
                 End If
             End If
@@ -1253,9 +1246,7 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
             End If
         Next i
 
-        Dim r As Double
-        r = (0.5 * deltaBest(1)) + deltaBest(2)
-        Return r
+        Return (0.5 * deltaBest(1)) + deltaBest(2)
     End Function
     Public Function EstimateDelta_NoInbreeding_OneStartingPoint(ByVal sample1 As Integer, ByVal sample2 As Integer, Optional ByVal blnRandom As Boolean = False) As Double()
         'minimizes the log likelihood equation for one starting point
@@ -1361,25 +1352,21 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
             ' evaluations per start.
             iters = iters + 2
             ffac = -1
-            Dim amotryOut As Double
             ' The first trial point is a reflection. With ndim = 2 and fac = -1, fac1 = 1 and fac2
             ' = 2, so PTR = psum - 2*p(ihi), which mirrors the worst vertex through the middle of
             ' the other two. Example: for vertices (0,0), (1,0), (0,1) with worst (1,0), psum =
             ' (1,1) and PTR = (-1,1). That point gets the out-of-range penalty and is rejected.
-            amotryOut = amotry_delta_NoInbreeding(sample1, sample2, p, y, psum, NDIM, ihi, ffac)
-            Dim y_try As Double = amotryOut
+            Dim y_try As Double = amotry_delta_NoInbreeding(sample1, sample2, p, y, psum, NDIM, ihi, ffac)
             ' If the reflection beat the best vertex, the search tries going twice as far. If it
             ' is still no better than the second-worst vertex, it contracts halfway instead.
             If y_try <= y(ilo) Then
                 ffac = 2
-                amotryOut = amotry_delta_NoInbreeding(sample1, sample2, p, y, psum, NDIM, ihi, ffac)
-                y_try = amotryOut
+                y_try = amotry_delta_NoInbreeding(sample1, sample2, p, y, psum, NDIM, ihi, ffac)
             Else
                 If y_try >= y(inhi) Then
                     ysave = y(ihi)
                     ffac = 0.5
-                    amotryOut = amotry_delta_NoInbreeding(sample1, sample2, p, y, psum, NDIM, ihi, ffac)
-                    y_try = amotryOut
+                    y_try = amotry_delta_NoInbreeding(sample1, sample2, p, y, psum, NDIM, ihi, ffac)
                     ' Even the contraction did not improve on the worst vertex, so every vertex
                     ' except the best is pulled halfway toward the best and re-evaluated. psum
                     ' must be rebuilt afterwards because the vertices changed outside amotry.
