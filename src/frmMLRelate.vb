@@ -1,6 +1,5 @@
 Option Strict On
 
-Imports dornelor_library
 Imports dornelor_library.FileProcedures
 Imports System.Text
 
@@ -155,7 +154,7 @@ Public Class frmMLRelate
         Update()
 
         ' One p value is read per locus, in the same order as the locus IDs.
-        testStatistic = mData.DataBaseline.HWTestPValuesRoussetRaymond(CDbl(IRandomizations))
+        testStatistic = mData.DataBaseline.HWTestPValuesRoussetRaymond(IRandomizations)
 
         strOutput = "Hardy-Weinberg test for heterozygote deficiency" & vbCrLf
         strOutput = strOutput & vbCrLf
@@ -168,7 +167,7 @@ Public Class frmMLRelate
         strOutput = strOutput & vbCrLf
         ' The header is padded to the same width as the padded locus IDs, so the PValue column
         ' lines up under the tab.
-        strOutput = strOutput & "Locus".PadRight(CType(mData.DataBaseline, CGenotypesInSample).LocusIDsPaddedLength) & vbTab & "PValue" & vbCrLf
+        strOutput = strOutput & "Locus".PadRight(mData.DataBaseline.LocusIDsPaddedLength) & vbTab & "PValue" & vbCrLf
         strOutput = strOutput & vbCrLf
 
         For i = 0 To mData.NLoci - 1
@@ -207,7 +206,7 @@ Public Class frmMLRelate
         strTmp = strTmp & vbCrLf
 
         ' Same padding as the locus rows from SampleSizesToString, so the N column aligns.
-        strTmp = strTmp & "Locus".PadRight(CType(mData.DataBaseline, CGenotypesInSample).LocusIDsPaddedLength) & vbTab & "N" & vbCrLf
+        strTmp = strTmp & "Locus".PadRight(mData.DataBaseline.LocusIDsPaddedLength) & vbTab & "N" & vbCrLf
         strTmp = strTmp & mData.DataBaseline.SampleSizesToString
 
         rtbGeneral.Select(0, 0)
