@@ -1053,41 +1053,25 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         'assign the null delta array------------
         Select Case Ho
             Case RelationshipEnum.Relationship.Unrelated
-                delta0(0) = 1
-                delta0(1) = 0
-                delta0(2) = 0
+                delta0 = Delta_U
             Case RelationshipEnum.Relationship.HalfSibs
-                delta0(0) = 0.5
-                delta0(1) = 0.5
-                delta0(2) = 0
+                delta0 = Delta_HS
             Case RelationshipEnum.Relationship.FullSibs
-                delta0(0) = 0.25
-                delta0(1) = 0.5
-                delta0(2) = 0.25
+                delta0 = Delta_FS
             Case RelationshipEnum.Relationship.ParentOffspring
-                delta0(0) = 0
-                delta0(1) = 1
-                delta0(2) = 0
+                delta0 = Delta_PO
         End Select
         '---------------------------------------
         'assign the alternative delta array------------
         Select Case Ha
             Case RelationshipEnum.Relationship.Unrelated
-                deltaA(0) = 1
-                deltaA(1) = 0
-                deltaA(2) = 0
+                deltaA = Delta_U
             Case RelationshipEnum.Relationship.HalfSibs
-                deltaA(0) = 0.5
-                deltaA(1) = 0.5
-                deltaA(2) = 0
+                deltaA = Delta_HS
             Case RelationshipEnum.Relationship.FullSibs
-                deltaA(0) = 0.25
-                deltaA(1) = 0.5
-                deltaA(2) = 0.25
+                deltaA = Delta_FS
             Case RelationshipEnum.Relationship.ParentOffspring
-                deltaA(0) = 0
-                deltaA(1) = 1
-                deltaA(2) = 0
+                deltaA = Delta_PO
         End Select
         '---------------------------------------
 
@@ -1276,12 +1260,12 @@ Public Class CGenotypesInSample_MLRelatedness_WithNulls
         deltamin = New Double(2) {}
 
         NDIM = 2
-        MPTS = 3       'NDIM+1
+        MPTS = NDIM + 1
         ReDim p(MPTS - 1, NDIM - 1)
         ' Scaling by 0.45 keeps delta0 + delta1 at most 0.9, so every random vertex starts inside
         ' the region the likelihood accepts.
         If blnRandom Then
-            For i = 0 To 2
+            For i = 0 To MPTS - 1
                 p(i, 0) = 0.45 * RandomNumbers.RandomDouble
                 p(i, 1) = 0.45 * RandomNumbers.RandomDouble
             Next i
