@@ -23,11 +23,11 @@ Partial Class frmRelatednessHypothesisTest
     Friend WithEvents radFullSiblings_Ho As System.Windows.Forms.RadioButton
     Friend WithEvents radHalfSiblings_Ho As System.Windows.Forms.RadioButton
     Friend WithEvents radParentOffspring_Ho As System.Windows.Forms.RadioButton
-    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-    Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
-    Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton
-    Friend WithEvents RadioButton3 As System.Windows.Forms.RadioButton
-    Friend WithEvents RadioButton4 As System.Windows.Forms.RadioButton
+    Friend WithEvents groupAlternative As System.Windows.Forms.GroupBox
+    Friend WithEvents radParentOffspring_Ha As System.Windows.Forms.RadioButton
+    Friend WithEvents radHalfSiblings_Ha As System.Windows.Forms.RadioButton
+    Friend WithEvents radFullSiblings_Ha As System.Windows.Forms.RadioButton
+    Friend WithEvents radUnrelated_Ha As System.Windows.Forms.RadioButton
     Friend WithEvents cmdOK As System.Windows.Forms.Button
     Friend WithEvents cmdCancel As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
@@ -48,11 +48,11 @@ Partial Class frmRelatednessHypothesisTest
         Me.radHalfSiblings_Ho = New System.Windows.Forms.RadioButton
         Me.radFullSiblings_Ho = New System.Windows.Forms.RadioButton
         Me.radUnrelated_Ho = New System.Windows.Forms.RadioButton
-        Me.GroupBox1 = New System.Windows.Forms.GroupBox
-        Me.RadioButton1 = New System.Windows.Forms.RadioButton
-        Me.RadioButton2 = New System.Windows.Forms.RadioButton
-        Me.RadioButton3 = New System.Windows.Forms.RadioButton
-        Me.RadioButton4 = New System.Windows.Forms.RadioButton
+        Me.groupAlternative = New System.Windows.Forms.GroupBox
+        Me.radParentOffspring_Ha = New System.Windows.Forms.RadioButton
+        Me.radHalfSiblings_Ha = New System.Windows.Forms.RadioButton
+        Me.radFullSiblings_Ha = New System.Windows.Forms.RadioButton
+        Me.radUnrelated_Ha = New System.Windows.Forms.RadioButton
         Me.cmdOK = New System.Windows.Forms.Button
         Me.cmdCancel = New System.Windows.Forms.Button
         Me.Label1 = New System.Windows.Forms.Label
@@ -62,7 +62,7 @@ Partial Class frmRelatednessHypothesisTest
         Me.Label5 = New System.Windows.Forms.Label
         Me.Label6 = New System.Windows.Forms.Label
         Me.groupNull.SuspendLayout()
-        Me.GroupBox1.SuspendLayout()
+        Me.groupAlternative.SuspendLayout()
         Me.SuspendLayout()
         '
         'listInd1
@@ -121,47 +121,47 @@ Partial Class frmRelatednessHypothesisTest
         Me.radUnrelated_Ho.TabIndex = 0
         Me.radUnrelated_Ho.Text = "Unrelated"
         '
-        'GroupBox1
+        'groupAlternative
         '
-        Me.GroupBox1.Controls.AddRange(New System.Windows.Forms.Control() {Me.RadioButton1, Me.RadioButton2, Me.RadioButton3, Me.RadioButton4})
-        Me.GroupBox1.Location = New System.Drawing.Point(392, 304)
-        Me.GroupBox1.Name = "GroupBox1"
-        Me.GroupBox1.Size = New System.Drawing.Size(160, 128)
-        Me.GroupBox1.TabIndex = 3
-        Me.GroupBox1.TabStop = False
-        Me.GroupBox1.Text = "Alternative Relationship"
+        Me.groupAlternative.Controls.AddRange(New System.Windows.Forms.Control() {Me.radParentOffspring_Ha, Me.radHalfSiblings_Ha, Me.radFullSiblings_Ha, Me.radUnrelated_Ha})
+        Me.groupAlternative.Location = New System.Drawing.Point(392, 304)
+        Me.groupAlternative.Name = "groupAlternative"
+        Me.groupAlternative.Size = New System.Drawing.Size(160, 128)
+        Me.groupAlternative.TabIndex = 3
+        Me.groupAlternative.TabStop = False
+        Me.groupAlternative.Text = "Alternative Relationship"
         '
-        'RadioButton1
+        'radParentOffspring_Ha
         '
-        Me.RadioButton1.Location = New System.Drawing.Point(24, 96)
-        Me.RadioButton1.Name = "RadioButton1"
-        Me.RadioButton1.Size = New System.Drawing.Size(110, 16)
-        Me.RadioButton1.TabIndex = 3
-        Me.RadioButton1.Text = "ParentOffspring"
+        Me.radParentOffspring_Ha.Location = New System.Drawing.Point(24, 96)
+        Me.radParentOffspring_Ha.Name = "radParentOffspring_Ha"
+        Me.radParentOffspring_Ha.Size = New System.Drawing.Size(110, 16)
+        Me.radParentOffspring_Ha.TabIndex = 3
+        Me.radParentOffspring_Ha.Text = "ParentOffspring"
         '
-        'RadioButton2
+        'radHalfSiblings_Ha
         '
-        Me.RadioButton2.Location = New System.Drawing.Point(24, 48)
-        Me.RadioButton2.Name = "RadioButton2"
-        Me.RadioButton2.Size = New System.Drawing.Size(110, 16)
-        Me.RadioButton2.TabIndex = 2
-        Me.RadioButton2.Text = "Half siblings"
+        Me.radHalfSiblings_Ha.Location = New System.Drawing.Point(24, 48)
+        Me.radHalfSiblings_Ha.Name = "radHalfSiblings_Ha"
+        Me.radHalfSiblings_Ha.Size = New System.Drawing.Size(110, 16)
+        Me.radHalfSiblings_Ha.TabIndex = 2
+        Me.radHalfSiblings_Ha.Text = "Half siblings"
         '
-        'RadioButton3
+        'radFullSiblings_Ha
         '
-        Me.RadioButton3.Location = New System.Drawing.Point(24, 72)
-        Me.RadioButton3.Name = "RadioButton3"
-        Me.RadioButton3.Size = New System.Drawing.Size(110, 16)
-        Me.RadioButton3.TabIndex = 1
-        Me.RadioButton3.Text = "Full siblings"
+        Me.radFullSiblings_Ha.Location = New System.Drawing.Point(24, 72)
+        Me.radFullSiblings_Ha.Name = "radFullSiblings_Ha"
+        Me.radFullSiblings_Ha.Size = New System.Drawing.Size(110, 16)
+        Me.radFullSiblings_Ha.TabIndex = 1
+        Me.radFullSiblings_Ha.Text = "Full siblings"
         '
-        'RadioButton4
+        'radUnrelated_Ha
         '
-        Me.RadioButton4.Location = New System.Drawing.Point(24, 24)
-        Me.RadioButton4.Name = "RadioButton4"
-        Me.RadioButton4.Size = New System.Drawing.Size(110, 16)
-        Me.RadioButton4.TabIndex = 0
-        Me.RadioButton4.Text = "Unrelated"
+        Me.radUnrelated_Ha.Location = New System.Drawing.Point(24, 24)
+        Me.radUnrelated_Ha.Name = "radUnrelated_Ha"
+        Me.radUnrelated_Ha.Size = New System.Drawing.Size(110, 16)
+        Me.radUnrelated_Ha.TabIndex = 0
+        Me.radUnrelated_Ha.Text = "Unrelated"
         '
         'cmdOK
         '
@@ -244,14 +244,14 @@ Partial Class frmRelatednessHypothesisTest
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.CancelButton = Me.cmdCancel
         Me.ClientSize = New System.Drawing.Size(576, 453)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label6, Me.Label5, Me.Label4, Me.Label3, Me.Label2, Me.Label1, Me.cmdCancel, Me.cmdOK, Me.GroupBox1, Me.groupNull, Me.listInd2, Me.listInd1})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label6, Me.Label5, Me.Label4, Me.Label3, Me.Label2, Me.Label1, Me.cmdCancel, Me.cmdOK, Me.groupAlternative, Me.groupNull, Me.listInd2, Me.listInd1})
         Me.MaximumSize = New System.Drawing.Size(584, 480)
         Me.MinimumSize = New System.Drawing.Size(584, 456)
         Me.Name = "frmRelatednessHypothesisTest"
         Me.SizeGripStyle = System.Windows.Forms.SizeGripStyle.Hide
         Me.Text = "Likelihood Ratio Test"
         Me.groupNull.ResumeLayout(False)
-        Me.GroupBox1.ResumeLayout(False)
+        Me.groupAlternative.ResumeLayout(False)
         Me.ResumeLayout(False)
 
     End Sub

@@ -14,7 +14,7 @@ Public Class frmRelatednessHypothesisTest
         listInd1.SelectedIndex = 0
         listInd2.SelectedIndex = 0
         radUnrelated_Ho.Select()
-        RadioButton1.Select()
+        radParentOffspring_Ha.Select()
 
 
     End Sub
@@ -55,23 +55,20 @@ Public Class frmRelatednessHypothesisTest
         Ho = RelationshipEnum.Relationship.ParentOffspring
     End Sub
 
-    ''' <summary>
-    ''' The Ha buttons map as 4 Unrelated, 2 half siblings, 3 full siblings, 1 parent–offspring.
-    ''' </summary>
-    Private Sub RadioButton4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton4.CheckedChanged
+    Private Sub radUnrelated_Ha_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radUnrelated_Ha.CheckedChanged
         Ha = RelationshipEnum.Relationship.Unrelated
     End Sub
 
-    Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton2.CheckedChanged
+    Private Sub radHalfSiblings_Ha_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radHalfSiblings_Ha.CheckedChanged
         Ha = RelationshipEnum.Relationship.HalfSibs
 
     End Sub
 
-    Private Sub RadioButton3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton3.CheckedChanged
+    Private Sub radFullSiblings_Ha_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radFullSiblings_Ha.CheckedChanged
         Ha = RelationshipEnum.Relationship.FullSibs
     End Sub
 
-    Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
+    Private Sub radParentOffspring_Ha_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radParentOffspring_Ha.CheckedChanged
         Ha = RelationshipEnum.Relationship.ParentOffspring
 
     End Sub

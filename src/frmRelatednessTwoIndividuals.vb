@@ -4,7 +4,7 @@ Public Class frmRelatednessTwoIndividuals
     Public Ind1 As Integer
     Public Ind2 As Integer
 
-    Private Sub frmRelatednessHypothesisTest_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmRelatednessTwoIndividuals_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Setting index 0 fires SelectedIndexChanged, so Ind1 and Ind2 start at 0; both lists must
         ' be filled before the form loads.
         listInd1.SelectedIndex = 0

@@ -277,7 +277,7 @@ Public Class JobTests
         Dim frm As frmMLRelate = NewMainWindow()
 
         OpenFile(frm, "family.gen").Dispose()
-        Using New Dialogs(Sub(f) ChooseHypotheses(f, 0, 1, "radParentOffspring_Ho", "RadioButton4"), Dialogs.Type("100"))
+        Using New Dialogs(Sub(f) ChooseHypotheses(f, 0, 1, "radParentOffspring_Ho", "radUnrelated_Ha"), Dialogs.Type("100"))
             ClickMenu(frm, "Relationship", "Specific hypothesis test")
         End Using
 
@@ -291,7 +291,7 @@ Public Class JobTests
         Dim frm As frmMLRelate = NewMainWindow()
 
         OpenFile(frm, "family.gen").Dispose()
-        Using d As New Dialogs(Dialogs.Type("abc"), Dialogs.Press("OK"), Dialogs.Type("abc"), Sub(f) ChooseHypotheses(f, 0, 1, "radUnrelated_Ho", "RadioButton1"), Dialogs.Type("abc"))
+        Using d As New Dialogs(Dialogs.Type("abc"), Dialogs.Press("OK"), Dialogs.Type("abc"), Sub(f) ChooseHypotheses(f, 0, 1, "radUnrelated_Ho", "radParentOffspring_Ha"), Dialogs.Type("abc"))
             ClickMenu(frm, "Nulls", "Hardy-Weinberg test for excess homozygotes")
             Assert.Equal("Unable to determine how many randomizations you want.", d.Said.Last)
             ClickMenu(frm, "Relationship", "Confidence Sets")
