@@ -1,7 +1,7 @@
 ''' <summary>
-''' One test per menu job of frmMLRelate (JOBS.md), driven through its menus.
+''' One test per menu item of frmMLRelate, driven through its menus.
 ''' </summary>
-Public Class JobTests
+Public Class MenuTests
     Implements IDisposable
 
     Private Const NoFile As String = "You need to open a data file first."
